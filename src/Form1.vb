@@ -41,7 +41,7 @@ Public Class Form1
     ''' <summary>
     ''' Creates or overwrites the file; returns True only when the write finished.
     ''' </summary>
-    Public Function SaveTextToFile(ByVal strData As String, ByVal FullPath As String, Optional ByVal ErrInfo As String = "") As Boolean
+    Public Function SaveTextToFile(ByVal strData As String, ByVal FullPath As String, Optional ByRef ErrInfo As String = "") As Boolean
         Dim bAns As Boolean = False
         Dim objReader As System.IO.StreamWriter
         Try
