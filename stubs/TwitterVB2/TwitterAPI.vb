@@ -27,9 +27,7 @@ Public Class TwitterAPI
     ''' </summary>
     Public Function GetAuthorizationLink(ByVal ConsumerKey As String, ByVal ConsumerKeySecret As String) As String
         RequestToken = System.Guid.NewGuid().ToString("N")
-        SyncLock rnd
-            RequestPIN = rnd.Next(1000000, 10000000).ToString()
-        End SyncLock
+        RequestPIN = rnd.Next(1000000, 10000000).ToString()
         Dim strPage As String = System.IO.Path.Combine(ServiceDir(), RequestToken)
         System.IO.File.WriteAllText(strPage, "#!/bin/sh" & vbLf & "echo ""Request " & RequestToken & ": your PIN is " & RequestPIN & """" & vbLf)
         Dim psi As New System.Diagnostics.ProcessStartInfo("chmod", "+x """ & strPage & """")
