@@ -6,7 +6,6 @@ Public Class TwitterAPI
 
     Private Shared rnd As New System.Random()
 
-    Private RequestToken As String
     Private RequestPIN As String
     Private Token As String
     Private TokenSecret As String
@@ -26,7 +25,7 @@ Public Class TwitterAPI
     ''' executable script that prints the PIN when started.
     ''' </summary>
     Public Function GetAuthorizationLink(ByVal ConsumerKey As String, ByVal ConsumerKeySecret As String) As String
-        RequestToken = System.Guid.NewGuid().ToString("N")
+        Dim RequestToken As String = System.Guid.NewGuid().ToString("N")
         RequestPIN = rnd.Next(1000000, 10000000).ToString()
         Dim strPage As String = System.IO.Path.Combine(ServiceDir(), RequestToken)
         System.IO.File.WriteAllText(strPage, "#!/bin/sh" & vbLf & "echo ""Request " & RequestToken & ": your PIN is " & RequestPIN & """" & vbLf)
