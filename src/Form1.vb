@@ -136,8 +136,8 @@ Public Class Form1
             Else
                 If sErr <> "" Then
                     Label1.Text = "Error retrieving file: " & sErr
+                    System.Windows.Forms.Application.DoEvents()
                     System.Threading.Thread.Sleep(1000)
-                    Me.Close()
                 End If
             End If
         End If

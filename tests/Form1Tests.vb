@@ -52,6 +52,14 @@ Public Class Form1Tests
         Xunit.Assert.StartsWith("Loading Browser URL", frm.Label1.Text)
         Xunit.Assert.Single(Pages())
         frm.Close()
+
+        ' With the token but not its secret the form stays open for the PIN.
+        System.IO.File.WriteAllText(System.IO.Path.Combine(strCommonDir, "twitteroauth.txt"), "issued")
+        frm = ShownForm()
+        Xunit.Assert.False(frm.IsDisposed)
+        Xunit.Assert.StartsWith("Loading Browser URL", frm.Label1.Text)
+        Xunit.Assert.Equal(2, Pages().Length)
+        frm.Close()
     End Sub
 
     <Xunit.Fact>
