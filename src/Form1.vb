@@ -84,7 +84,8 @@ Public Class Form1
             Else
                 Label1.Text = "Error Saving File: " & sErr
             End If
-
+        Else
+            Label1.Text = "Error validating PIN"
         End If
 
 
@@ -119,12 +120,15 @@ Public Class Form1
                     End If
                     If sErr2 <> "" Then
                         Label1.Text = "error reading data to send file "
+                        System.Windows.Forms.Application.DoEvents()
                         System.Threading.Thread.Sleep(2000)
                         Me.Close()
                     End If
 
                 Catch ex As Exception
                     Label1.Text = "error sending data "
+                    System.Windows.Forms.Application.DoEvents()
+                    System.Threading.Thread.Sleep(2000)
                 Finally
                     ' Runs after both success and failure, so the form always closes once a send
                     ' has been tried.
