@@ -16,7 +16,7 @@ Public Class Form1
     Private sContents As String
     Private sErr As String
     Private sErr2 As String
-    Private bAns As String
+    Private bAns As Boolean
 
     ''' <summary>
     ''' Returns the whole file, or Nothing on failure with the message in ErrInfo.
@@ -70,15 +70,14 @@ Public Class Form1
             Dim strAssemblyLocation As String = System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0).FullyQualifiedName
             ' Token files live beside the program's main module.
             Dim strCommonDir As String = System.IO.Path.GetDirectoryName(strAssemblyLocation)
-            ' CStr stores the Boolean as "True" or "False", and If converts it back.
-            bAns = CStr(SaveTextToFile(OAuthToken, strCommonDir & "\twitteroauth.txt", sErr))
+            bAns = SaveTextToFile(OAuthToken, strCommonDir & "\twitteroauth.txt", sErr)
             If bAns Then
                 Label1.Text = "File Saved!" & strCommonDir & "\twitteroauth.txt"
             Else
                 Label1.Text = "Error Saving File: " & sErr
             End If
             ' The label is overwritten here, so only the second file's result stays shown.
-            bAns = CStr(SaveTextToFile(OAuthTokenSecret, strCommonDir & "\twitteroauth2.txt", sErr))
+            bAns = SaveTextToFile(OAuthTokenSecret, strCommonDir & "\twitteroauth2.txt", sErr)
             If bAns Then
                 Label1.Text = "File Saved!"
             Else
