@@ -114,8 +114,7 @@ Public Class Form1
                     ' In VB a Nothing string compares equal to "", so an unset sErr2 counts as no
                     ' error.
                     If sErr2 = "" Then
-                        Dim tosend As String = sContents
-                        tw.Update(tosend)
+                        tw.Update(sContents)
                     End If
                     If sErr2 <> "" Then
                         Label1.Text = "error reading data to send file "
@@ -161,9 +160,8 @@ Public Class Form1
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim strAssemblyLocation As String = System.Reflection.Assembly.GetExecutingAssembly.Location
-        Dim strAssemblyLocation2 As String = System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0).FullyQualifiedName
-        Dim strCommonDir As String = System.IO.Path.GetDirectoryName(strAssemblyLocation2)
+        Dim strAssemblyLocation As String = System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0).FullyQualifiedName
+        Dim strCommonDir As String = System.IO.Path.GetDirectoryName(strAssemblyLocation)
         Label1.Text = strCommonDir
     End Sub
 
