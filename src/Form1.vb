@@ -15,7 +15,7 @@ Public Class Form1
 
     Private sContents As String
     Private sErr As String
-    Private sErr2 As String
+    Private sDataErr As String
     Private bAns As Boolean
 
     ''' <summary>
@@ -90,7 +90,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim strAssemblyLocation As String = System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0).FullyQualifiedName
         Dim strCommonDir As String = System.IO.Path.GetDirectoryName(strAssemblyLocation)
 
@@ -110,13 +110,13 @@ Public Class Form1
                 Label1.Text = "sending data "
                 Try
                     tw.AuthenticateWith(consumerkey, consumerkeysecret, OAuthToken, OAuthTokenSecret)
-                    sContents = GetFileContents(strCommonDir & "\twitterdata.txt", sErr2)
-                    ' In VB a Nothing string compares equal to "", so an unset sErr2 counts as no
+                    sContents = GetFileContents(strCommonDir & "\twitterdata.txt", sDataErr)
+                    ' In VB a Nothing string compares equal to "", so an unset sDataErr counts as no
                     ' error.
-                    If sErr2 = "" Then
+                    If sDataErr = "" Then
                         tw.Update(sContents)
                     End If
-                    If sErr2 <> "" Then
+                    If sDataErr <> "" Then
                         Label1.Text = "error reading data to send file "
                         System.Windows.Forms.Application.DoEvents()
                         System.Threading.Thread.Sleep(2000)
@@ -173,7 +173,7 @@ Public Class Form1
         If sErr = "" Then
             ' Posting starts on load whenever the token file can be read, so a stored token sends
             ' the data file and closes the form with no click.
-            Call Button1_Click_1(sender, e)
+            Call Button1_Click(sender, e)
         End If
 
     End Sub
